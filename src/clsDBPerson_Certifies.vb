@@ -1,0 +1,4 @@
+Imports system.data.SqlClient
+Imports system.IO
+Partial Friend Class clsDBPerson_Certifies
+End Class
