@@ -13,6 +13,10 @@ Module mdlDecleration
     ''' Stays ProgramStart until other code assigns a new connection state.
     ''' </summary>
     Public g_DeviceSynchronised As DeveiceConnStatus = DeveiceConnStatus.ProgramStart
+    ''' <summary>
+    ''' The program's one connection to the docked device.
+    ''' </summary>
+    Public x_rapi As New RAPI
     Public Const g_strAppSettingFileName As String = "AppSettings.xml"
     Public g_strConnectionString As String
     Public g_strSQLCEConnectionString As String

@@ -213,6 +213,18 @@ Module mdlGeneralMethods
     End Function
 
     ''' <summary>
+    ''' Runs strSQL on SQL Server through g_strConnectionString. The returned set holds one table
+    ''' named strTable. Errors reach the caller.
+    ''' </summary>
+    Public Function ReturnDataset(ByVal strSQL As String, ByVal strTable As String) As DataSet
+        Dim ds As New DataSet
+        Using sdaAdapter As New SqlDataAdapter(strSQL, g_strConnectionString)
+            sdaAdapter.Fill(ds, strTable)
+        End Using
+        Return ds
+    End Function
+
+    ''' <summary>
     ''' Streams the SQL Server reader straight into the device table in one batch. Rows are
     ''' appended; nothing here clears strDeviceTable first.
     ''' </summary>
