@@ -38,4 +38,45 @@ Friend Module TestSupport
         Return lstTexts
     End Function
 
+    ''' <summary>
+    ''' Shows frmForm as the program does, so that its Load handler runs.
+    ''' </summary>
+    Friend Sub ShowForm(ByVal frmForm As Form)
+        frmForm.Show()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the button among ctlParent's controls (an explorer bar's entries too) that shows
+    ''' strText, as a user would.
+    ''' </summary>
+    Friend Sub ClickButton(ByVal ctlParent As Control, ByVal strText As String)
+        FindButton(ctlParent, strText).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Private Function FindButton(ByVal ctlParent As Control, ByVal strText As String) As Button
+        For Each ctlChild As Control In ctlParent.Controls
+            If TypeOf ctlChild Is Button AndAlso ctlChild.Text = strText Then Return CType(ctlChild, Button)
+            Dim btnFound As Button = FindButton(ctlChild, strText)
+            If btnFound IsNot Nothing Then Return btnFound
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Makes the grid row whose strColumn cell holds objValue the active row, as a user's click on it
+    ''' does.
+    ''' </summary>
+    Friend Sub SelectGridRow(ByVal ugGrid As Infragistics.Win.UltraWinGrid.UltraGrid, ByVal strColumn As String, ByVal objValue As Object)
+        Dim dgvGrid As DataGridView = ugGrid.Controls.OfType(Of DataGridView)().First()
+        For Each dgvRow As DataGridViewRow In dgvGrid.Rows
+            If Object.Equals(dgvRow.Cells(strColumn).Value, objValue) Then
+                dgvGrid.CurrentCell = dgvRow.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+                Exit Sub
+            End If
+        Next
+        Throw New InvalidOperationException("No grid row holds " & objValue.ToString())
+    End Sub
+
 End Module
