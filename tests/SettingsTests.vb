@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Windows.Forms
 
 ''' <summary>
 ''' The settings file that clsSettings saves and loads, and the start-up that copies it into the
@@ -58,6 +59,70 @@ Public Class SettingsTests
     Friend Shared Sub RunStartup()
         Dim objApp As New BrivaTor.My.MyApplication
         GetType(BrivaTor.My.MyApplication).GetMethod("MyApplication_Startup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objApp, New Object() {objApp, Nothing})
+    End Sub
+
+End Class
+
+''' <summary>
+''' The settings dialogs: the password that guards them, the certificate folder and the SQL Server
+''' connection string that they save.
+''' </summary>
+Public Class SettingsDialogTests
+
+    <Fact>
+    Public Sub SettingsOpenOnlyWithTheAdminPassword()
+        Using frm As New frmAdminPass
+            ShowForm(frm)
+            frm.txtPassword.Text = "wrong"
+            Assert.Equal({"Wrong password!"}, AnswerMessageBoxes(Sub() frm.btnOK.PerformClick()))
+            Assert.NotEqual(DialogResult.OK, frm.DialogResult)
+
+            frm.txtPassword.Text = g_AdminPassword
+            frm.btnOK.PerformClick()
+            Assert.Equal(DialogResult.OK, frm.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DialogsSaveTheSettingsForNowAndTheNextStart()
+        Dim strConnection As String = System.Configuration.ConfigurationManager.AppSettings("TestSQLConnectionString")
+        Dim strKept As String = If(File.Exists(clsSettings.SettingsFile), File.ReadAllText(clsSettings.SettingsFile), Nothing)
+        Dim objKept As clsSettings = g_AppSettings
+        Try
+            g_AppSettings = New clsSettings
+            g_strConnectionString = Nothing
+            Using frm As New frmDatabaseConnection
+                ShowForm(frm)
+                frm.txtConnectionString.Text = "Data Source=elsewhere"
+                frm.btnExit.PerformClick()
+            End Using
+            Assert.Null(g_strConnectionString)
+
+            Using frm As New frmDatabaseConnection
+                ShowForm(frm)
+                frm.txtConnectionString.Text = strConnection
+                frm.btnSave.PerformClick()
+            End Using
+            Using frm As New frmSettings
+                ShowForm(frm)
+                frm.txtCertDirectory.Text = "/tmp/brivator-certs"
+                frm.btnSave.PerformClick()
+            End Using
+            ' At once: the data classes reach the server through the new connection string.
+            Assert.Equal(strConnection, g_strConnectionString)
+            clsDBLocation.GetDataTable()
+
+            ' At the next start: the settings file gives the start-up the new values.
+            g_strConnectionString = Nothing
+            g_strCertDirectory = Nothing
+            g_AppSettings = clsSettings.LoadSettings()
+            SettingsTests.RunStartup()
+            Assert.Equal(strConnection, g_strConnectionString)
+            Assert.Equal("/tmp/brivator-certs", g_strCertDirectory)
+        Finally
+            If strKept Is Nothing Then File.Delete(clsSettings.SettingsFile) Else File.WriteAllText(clsSettings.SettingsFile, strKept)
+            g_AppSettings = objKept
+        End Try
     End Sub
 
 End Class
