@@ -247,7 +247,7 @@ Public Class frmAddEditItem
         Dim strFilePath As String = g_strCertDirectory & "\" & m_strCertPhotoFileName
 
         If System.IO.File.Exists(strFilePath) Then
-            System.Diagnostics.Process.Start(strFilePath)
+            OpenWithDesktop(strFilePath)
         Else
             MessageBox.Show("No photo found!")
         End If

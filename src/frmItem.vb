@@ -257,7 +257,7 @@ Public Class frmItem
                         ' The certificate path is the shared certificate directory plus the stored
                         ' file name.
                         If System.IO.File.Exists(g_strCertDirectory & "\" & strFileName) Then
-                            System.Diagnostics.Process.Start(g_strCertDirectory & "\" & strFileName)
+                            OpenWithDesktop(g_strCertDirectory & "\" & strFileName)
                         Else
                             MessageBox.Show("Cert photo not found!")
                         End If

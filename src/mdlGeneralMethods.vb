@@ -525,6 +525,18 @@ Module mdlGeneralMethods
     End Sub
 
     ''' <summary>
+    ''' Opens a file, such as a certificate photo, in the program that the desktop gives its type.
+    ''' Mono's shell open refuses documents, so under Mono the file goes to the desktop's xdg-open.
+    ''' </summary>
+    Public Sub OpenWithDesktop(ByVal strFilePath As String)
+        If Type.GetType("Mono.Runtime") Is Nothing Then
+            System.Diagnostics.Process.Start(strFilePath)
+        Else
+            System.Diagnostics.Process.Start("xdg-open", """" & strFilePath.Replace("\", "/") & """")
+        End If
+    End Sub
+
+    ''' <summary>
     ''' A missing file does nothing. Delete errors, such as a locked file, are swallowed.
     ''' </summary>
     Public Sub DeleteFile(ByVal strFilePath As String)
