@@ -23,17 +23,6 @@ Public Class DeviceTests
         Next
     End Sub
 
-    ''' <summary>
-    ''' Pumps the form's messages until blnDone holds or the seconds run out.
-    ''' </summary>
-    Private Shared Sub WaitFor(ByVal blnDone As Func(Of Boolean), Optional ByVal intSeconds As Integer = 15)
-        Dim dtEnd As Date = Now.AddSeconds(intSeconds)
-        Do Until blnDone() OrElse Now > dtEnd
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
     <Fact>
     Public Sub DataSyncFollowsTheDeviceAndRefusesItsDatabaseWithoutALicence()
         Using frm As New frmDataSync

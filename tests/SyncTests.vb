@@ -94,11 +94,7 @@ Public Class SyncTests
             Dim lstTexts As List(Of String) = AnswerMessageBoxes(
                 Sub()
                     frm.bgWorker.RunWorkerAsync()
-                    Dim dtEnd As Date = Now.AddSeconds(60)
-                    Do Until frm.RichTextBox1.Text.Contains("Total Time To Synchronize") OrElse Now > dtEnd
-                        Application.DoEvents()
-                        Threading.Thread.Sleep(20)
-                    Loop
+                    WaitFor(Function() frm.RichTextBox1.Text.Contains("Total Time To Synchronize"), 60)
                 End Sub)
 
             Assert.Empty(lstTexts)

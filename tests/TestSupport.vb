@@ -79,4 +79,15 @@ Friend Module TestSupport
         Throw New InvalidOperationException("No grid row holds " & objValue.ToString())
     End Sub
 
+    ''' <summary>
+    ''' Pumps the form's messages until blnDone holds or the seconds run out.
+    ''' </summary>
+    Friend Sub WaitFor(ByVal blnDone As Func(Of Boolean), Optional ByVal intSeconds As Integer = 15)
+        Dim dtEnd As Date = Now.AddSeconds(intSeconds)
+        Do Until blnDone() OrElse Now > dtEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
 End Module
