@@ -1852,9 +1852,7 @@ Friend NotInheritable Class clsDBLocation
                 Dim guidLocationID As Guid = clsDBLocation.Insert(strLocation, Date.UtcNow)
             End If
         Catch ex As Exception
-            ' Errors are shown in a message box and not rethrown, so callers cannot tell whether
-            ' the location was saved.
-            MessageBox.Show("Error Saving Location.")
+            Throw New ApplicationException("clsDBLocation.AddLocation: Error saving data to table ""Location"": " & ex.Message, ex)
         End Try
 
     End Sub

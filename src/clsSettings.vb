@@ -25,8 +25,8 @@ Public Class clsSettings
     End Property
 
     ''' <summary>
-    ''' Every failure, such as access denied or a serialization error, is caught and dropped. The
-    ''' caller gets no sign that nothing was written.
+    ''' Every failure, such as access denied or a serialization error, is caught and shown in a
+    ''' message box.
     ''' </summary>
     Public Sub SaveSettings()
         Try
@@ -42,7 +42,8 @@ Public Class clsSettings
                 m_Filestream.Flush()
                 m_Filestream.Close()
             End Using
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("Error Saving Settings. " & ex.Message)
         End Try
     End Sub
 
@@ -62,7 +63,8 @@ Public Class clsSettings
                 m_Filestream.Flush()
                 m_Filestream.Close()
             End Using
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("Error Saving Settings. " & ex.Message)
         End Try
     End Sub
 
@@ -82,7 +84,8 @@ Public Class clsSettings
                 m_Filestream.Flush()
                 m_Filestream.Close()
             End Using
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("Error Saving Settings. " & ex.Message)
         End Try
     End Sub
 
@@ -98,7 +101,8 @@ Public Class clsSettings
                 m_Filestream.Flush()
                 m_Filestream.Close()
             End Using
-        Catch
+        Catch ex As Exception
+            MessageBox.Show("Error Saving Settings. " & ex.Message)
         End Try
     End Sub
 

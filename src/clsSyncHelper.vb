@@ -74,7 +74,10 @@ Public Class clsSyncHelper
             ' the server are not picked up here.
             If (scopeProvision.ScopeExists(localScopeName) = False) Then
                 ' Getting the schema from server database
-                Dim scopeDesc As DbSyncScopeDescription = SqlSyncDescriptionBuilder.GetDescriptionForScope(g_strSyncScope, New SqlConnection(m_strServerConnectionString))
+                Dim scopeDesc As DbSyncScopeDescription
+                Using sqlConn As New SqlConnection(m_strServerConnectionString)
+                    scopeDesc = SqlSyncDescriptionBuilder.GetDescriptionForScope(g_strSyncScope, sqlConn)
+                End Using
 
                 ' Provision the subscriber database to the scope 
                 scopeProvision.PopulateFromScopeDescription(scopeDesc)
@@ -210,7 +213,13 @@ Public Class clsSyncHelper
         ' throw. It has to be set before SynchronizeProviders runs.
         m_srcProvider.MemoryDataCacheSize = CUInt(ConfigurationManager.AppSettings("MemoryDataCacheSize"))
 
-        Dim LastSync As SyncOperationStatistics = SynchronizeProviders(m_srcProvider, m_destProvider)
+        Dim LastSync As SyncOperationStatistics
+        Try
+            LastSync = SynchronizeProviders(m_srcProvider, m_destProvider)
+        Finally
+            m_srcProvider.Connection.Dispose()
+            myConnection.Dispose()
+        End Try
 
         Return LastSync
 
@@ -220,11 +229,11 @@ Public Class clsSyncHelper
 
 #Region " SQLServer BatchSpooled/Applied Events "
 
-    Private Sub m_srcProvider_BatchApplied(ByVal sender As Object, ByVal e As DbBatchAppliedEventArgs) Handles m_srcProvider.BatchApplied
+    Private Sub m_srcProvider_BatchApplied(ByVal sender As Object, ByVal e As DbBatchAppliedEventArgs)
         RaiseEvent SQLServerBatchAppliedEvent(sender, e)
     End Sub
 
-    Private Sub m_srcProvider_BatchSpooled(ByVal sender As Object, ByVal e As DbBatchSpooledEventArgs) Handles m_srcProvider.BatchSpooled
+    Private Sub m_srcProvider_BatchSpooled(ByVal sender As Object, ByVal e As DbBatchSpooledEventArgs)
         RaiseEvent SQLServerBatchSpooledEvent(sender, e)
     End Sub
 
@@ -232,11 +241,11 @@ Public Class clsSyncHelper
 
 #Region " CE BatchSpooled/Applied Events "
 
-    Private Sub m_destProvider_BatchApplied(ByVal sender As Object, ByVal e As DbBatchAppliedEventArgs) Handles m_destProvider.BatchApplied
+    Private Sub m_destProvider_BatchApplied(ByVal sender As Object, ByVal e As DbBatchAppliedEventArgs)
         RaiseEvent CEServerBatchAppliedEvent(sender, e)
     End Sub
 
-    Private Sub m_destProvider_BatchSpooled(ByVal sender As Object, ByVal e As DbBatchSpooledEventArgs) Handles m_destProvider.BatchSpooled
+    Private Sub m_destProvider_BatchSpooled(ByVal sender As Object, ByVal e As DbBatchSpooledEventArgs)
         RaiseEvent CEServerBatchSpooledEvent(sender, e)
     End Sub
 

@@ -98,10 +98,10 @@ Public Class frmAddEditItem
         Dim dt As DataTable = clsDBItem.GetDataTable(New SqlClient.SqlParameter("@ItemBarcode", strBarcode))
 
         Dim guidID As Guid
-        ' The match is by barcode, not by m_guidID. An add whose barcode already exists updates
-        ' that record instead of inserting a second one.
-        If dt.Rows.Count > 0 Then
-            guidID = dt.Rows(0)("ItemID")
+        ' An edit updates the edited item. An add is matched by barcode, so an add whose barcode
+        ' already exists updates that record instead of inserting a second one.
+        If m_guidID <> Nothing OrElse dt.Rows.Count > 0 Then
+            guidID = If(m_guidID <> Nothing, m_guidID, dt.Rows(0)("ItemID"))
 
             Dim colExtras As New List(Of SqlClient.SqlParameter)
             colExtras.Add(New SqlClient.SqlParameter("@ItemSize", strSize))
@@ -145,7 +145,7 @@ Public Class frmAddEditItem
 
         If ds.Tables(0).Rows.Count > 0 Then
 
-            ' The barcode is the key SaveItem looks records up by, so it is locked while editing.
+            ' The barcode identifies the item, so it is locked while editing.
             txtBarcode.Enabled = False
 
             ' Appending "" turns a DBNull column into an empty string.
@@ -196,7 +196,7 @@ Public Class frmAddEditItem
         txtLength.Text = "0"
         txtBarcode.Text = ""
         txtCertificateNo.Text = ""
-        cboDescription.SelectedValue = -1
+        cboDescription.SelectedIndex = -1
         txtLegs.Text = "0"
         ckbOutOfService.Checked = False
         cboLocation.SelectedIndex = -1

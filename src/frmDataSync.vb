@@ -73,7 +73,7 @@ Public Class frmDataSync
 
                         ' The SQL CE row's own ModifiedUTCTime is passed, not the current time, so
                         ' both copies carry the same stamp afterwards.
-                        clsDBItem.Update(objItemID, objItemSerialNo, objItemLength, _
+                        clsDBItem.Update(objItemID, objItemSize, objItemLength, _
                             objItemNoOfLegs, objItemWWL, objItemLocationID, _
                             objItemCertificateNo, objItemLastTagged, objItemisRepaired, _
                             objItemisOutOfService, objItemInitials, objItemBarcode, _
@@ -109,7 +109,7 @@ Public Class frmDataSync
                     Dim objItemCertFileName As String = CStr(dbLocalItem.Rows(0)("ItemCertFileName"))
                     Dim dtPCItemLastModifiedDateTime As DateTime = CDate(dbLocalItem.Rows(0)("ModifiedUTCTime"))
 
-                    clsDBItem.Insert(objItemID, objItemSerialNo, objItemLength, _
+                    clsDBItem.Insert(objItemID, objItemSize, objItemLength, _
                             objItemNoOfLegs, objItemWWL, objItemLocationID, _
                             objItemCertificateNo, objItemLastTagged, objItemisRepaired, _
                             objItemisOutOfService, objItemInitials, objItemBarcode, _
@@ -341,6 +341,7 @@ Public Class frmDataSync
 
                 If objPeerID = New Guid Then
                     MessageBox.Show("Cannot find mobile's database. Please re-launch the application on mobile device to initial database")
+                    Me.tmrSync.Enabled = True
                     Exit Sub
                 End If
 
@@ -357,6 +358,7 @@ Public Class frmDataSync
         Catch ex As Exception
             MessageBox.Show("Error in syncing data. " & ex.Message)
             Me.btnSync.Enabled = True
+            Me.tmrSync.Enabled = True
         End Try
     End Sub
 
@@ -508,6 +510,8 @@ Public Class frmDataSync
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            ' Rethrown so that the completion handler gets it in e.Error.
+            Throw
         End Try
 
     End Sub
@@ -522,9 +526,10 @@ Public Class frmDataSync
     Private Sub bgWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgWorker.RunWorkerCompleted
 
         objProgressBar.Value = 100
-        lblStatus.Text = "Synchronization Completed!"
-        ' m_statsSync stays Nothing until SyncData has returned in this form's lifetime.
-        If m_statsSync IsNot Nothing Then
+        lblStatus.Text = If(e.Error Is Nothing, "Synchronization Completed!", "Synchronization Failed!")
+        ' m_statsSync stays Nothing until SyncData has returned in this form's lifetime. A failed
+        ' run shows no statistics, as they may be an earlier run's.
+        If m_statsSync IsNot Nothing AndAlso e.Error Is Nothing Then
             Dim timeSpanBasedAtEndTime As TimeSpan = m_statsSync.SyncEndTime.Subtract(m_statsSync.SyncStartTime)
 
             RichTextBox1.AppendText("Start Time: " & m_statsSync.SyncStartTime & vbCrLf)

@@ -173,6 +173,8 @@ Public Class frmItem
                 ' Assigning to the WithEvents field moves the RowExported handler to the new
                 ' exporter, so later exports still write the certificate links.
                 Me.UltraGridExcelExporter1 = New Infragistics.Win.UltraWinGrid.ExcelExport.UltraGridExcelExporter
+            Else
+                MsgBox("ExcelExportFailed : " & ex.Message)
             End If
         Catch ex As Exception
             MsgBox("ExcelExportFailed : " & ex.Message)
@@ -253,7 +255,8 @@ Public Class frmItem
                     End If
                 Case "View Cert"
                     If Not Me.dgItem.ActiveRow Is Nothing AndAlso Me.dgItem.Selected.Rows.Count <= 1 Then
-                        Dim strFileName As String = CStr(Me.dgItem.ActiveRow.Cells("ItemCertFileName").Value)
+                        ' Appending "" turns a null file name into an empty string.
+                        Dim strFileName As String = Me.dgItem.ActiveRow.Cells("ItemCertFileName").Value & ""
                         ' The certificate path is the shared certificate directory plus the stored
                         ' file name.
                         If System.IO.File.Exists(g_strCertDirectory & "\" & strFileName) Then
@@ -283,7 +286,7 @@ Public Class frmItem
                     Me.Close()
             End Select
         Catch ex As Exception
-
+            MessageBox.Show("Error: " & ex.Message)
         End Try
     End Sub
 End Class

@@ -63,6 +63,8 @@ Public Class frmLocation
             m_dsDataSet = New DataSet()
             m_daAdapter.Fill(m_dsDataSet)
 
+            ' The table has no default key, so a row typed into the add row gets a new LocationID.
+            AddHandler m_dsDataSet.Tables(0).TableNewRow, Sub(objSender, eRow) eRow.Row("LocationID") = Guid.NewGuid
             Me.dgView.DataSource = m_dsDataSet.Tables(0)
 
 
@@ -89,19 +91,23 @@ Public Class frmLocation
         ' the timestamp below updates a cell too, and this check keeps that write from starting
         ' another save.
         If e.Cell.Column.Header.Caption <> "ModifiedUTCTime" Then
-            e.Cell.Row.Cells("ModifiedUTCTime").Value = DateTime.UtcNow
-            dgView.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.CommitRow)
-            dgView.UpdateData()
+            Try
+                e.Cell.Row.Cells("ModifiedUTCTime").Value = DateTime.UtcNow
+                dgView.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.CommitRow)
+                dgView.UpdateData()
 
-            Dim cb As SqlCommandBuilder
-            ' The builder derives the UPDATE from the adapter's SELECT, so that query must keep
-            ' returning LocationID as the table key.
-            cb = New SqlCommandBuilder(Me.m_daAdapter)
-            cb.GetUpdateCommand()
+                Dim cb As SqlCommandBuilder
+                ' The builder derives the UPDATE from the adapter's SELECT, so that query must keep
+                ' returning LocationID as the table key.
+                cb = New SqlCommandBuilder(Me.m_daAdapter)
+                cb.GetUpdateCommand()
 
-            Me.m_daAdapter.AcceptChangesDuringFill = True
-            Me.m_daAdapter.AcceptChangesDuringUpdate = True
-            Me.m_daAdapter.Update(Me.dgView.DataSource)
+                Me.m_daAdapter.AcceptChangesDuringFill = True
+                Me.m_daAdapter.AcceptChangesDuringUpdate = True
+                Me.m_daAdapter.Update(Me.dgView.DataSource)
+            Catch ex As Exception
+                MessageBox.Show("Error Saving Location.")
+            End Try
         End If
     End Sub
 

@@ -40,8 +40,9 @@ Public Class frmMain
             ' Settings open only when the password dialog returns OK; cancelling or closing it
             ' leaves settings closed.
             If f.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Dim d As New frmSettings
-                d.ShowDialog()
+                Using d As New frmSettings
+                    d.ShowDialog()
+                End Using
             End If
         End Using
 

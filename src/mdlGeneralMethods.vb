@@ -346,11 +346,12 @@ Module mdlGeneralMethods
                     sqlCeCmd.CommandText = strSQL
                     sqlCeCmd.Connection = conn
                     sqlCeCmd.ExecuteNonQuery()
-                    closeSqlCeConnection(conn)
                 Catch ex As Exception
                     ' A failed row is reported and skipped; the remaining rows are still inserted
                     ' and True is still returned.
                     MsgBox("executeNonQuery() : " & ex.Message)
+                Finally
+                    closeSqlCeConnection(conn)
                 End Try
                 System.Threading.Thread.Sleep(5)
 
@@ -379,8 +380,8 @@ Module mdlGeneralMethods
         ' Description and WLL become folder names, so a backslash in either adds another folder
         ' level.
         Dim strCertFolder As String = strDescription & "\" & strWLL
-        If Directory.Exists(strCertFolder) = False Then
-            Directory.CreateDirectory(strCertFolder)
+        If Directory.Exists(g_strCertDirectory & "\" & strCertFolder) = False Then
+            Directory.CreateDirectory(g_strCertDirectory & "\" & strCertFolder)
         End If
 
         Return strCertFolder
@@ -487,7 +488,7 @@ Module mdlGeneralMethods
         If deviceDirs IsNot Nothing Then
             For Each fi As FileInformation In deviceDirs
 
-                If x_rapi.GetDeviceFileAttributes(strSrcDir & "\" & fi.FileName) <> RAPI.RAPIFileAttributes.FILE_ATTRIBUTE_DIRECTORY Then
+                If (x_rapi.GetDeviceFileAttributes(strSrcDir & "\" & fi.FileName) And RAPI.RAPIFileAttributes.FILE_ATTRIBUTE_DIRECTORY) = 0 Then
                     ' If the current file exists and is newer than what is
                     ' already on the PC, then update it
                     Dim bExists As Boolean = False
@@ -512,7 +513,7 @@ Module mdlGeneralMethods
                         End Try
                     End If
 
-                ElseIf x_rapi.GetDeviceFileAttributes(strSrcDir & "\" & fi.FileName) = RAPI.RAPIFileAttributes.FILE_ATTRIBUTE_DIRECTORY Then
+                ElseIf (x_rapi.GetDeviceFileAttributes(strSrcDir & "\" & fi.FileName) And RAPI.RAPIFileAttributes.FILE_ATTRIBUTE_DIRECTORY) <> 0 Then
                     ' Call back into the sync routine to replicate
                     ' the directory
 

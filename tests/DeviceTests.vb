@@ -49,6 +49,9 @@ Public Class DeviceTests
             Directory.Delete(m_strDevice, True)
             WaitFor(Function() g_DeviceSynchronised = DeveiceConnStatus.JustDisconnected)
             Assert.Equal(DeveiceConnStatus.JustDisconnected, g_DeviceSynchronised)
+            ' After the refusal the form still follows the device.
+            WaitFor(Function() frm.lblStatus.Text.StartsWith("Waiting"))
+            Assert.Equal("Waiting for device... Try to re-plug in the device...", frm.lblStatus.Text)
         End Using
     End Sub
 
@@ -63,6 +66,7 @@ Public Class DeviceTests
         WriteFile(Path.Combine(strDeviceCerts, "newer.jpg"), "device older", dtOld)
         WriteFile(Path.Combine(strDeviceCerts, "older.jpg"), "device newer", dtNew)
         WriteFile(Path.Combine(strDeviceCerts, "Chain", "1T", "taken.jpg"), "device photo", dtNew)
+        WriteFile(Path.Combine(strDeviceCerts, ".Hidden", "kept.jpg"), "hidden folder photo", dtNew)
 
         ' As bgWorker_DoWork calls them: to the device first, then back to the PC.
         SyncFileFolderToMobile(New DirectoryInfo(m_strPC), "\Certs")
@@ -72,6 +76,8 @@ Public Class DeviceTests
 
         SyncFileFolderToPC("\Certs", New DirectoryInfo(m_strPC))
         Assert.Equal("device photo", File.ReadAllText(Path.Combine(m_strPC, "Chain", "1T", "taken.jpg")))
+        ' A folder that carries another flag beside the folder flag is a folder all the same.
+        Assert.Equal("hidden folder photo", File.ReadAllText(Path.Combine(m_strPC, ".Hidden", "kept.jpg")))
         Assert.Equal("device newer", File.ReadAllText(Path.Combine(m_strPC, "older.jpg")))
         Assert.Equal("pc newer", File.ReadAllText(Path.Combine(m_strPC, "newer.jpg")))
     End Sub

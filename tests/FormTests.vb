@@ -36,6 +36,18 @@ Public Class FormTests
             Assert.Equal(strName & " B", drSaved("LocationDescription"))
             Assert.True(CDate(drSaved("ModifiedUTCTime")) > dtBefore)
 
+            ' A location typed into the grid's add row is saved as a new row.
+            Dim dgvGrid As DataGridView = frm.dgView.Controls.OfType(Of DataGridView)().First()
+            dgvGrid.CurrentCell = dgvGrid.Rows(dgvGrid.NewRowIndex).Cells("Location Description")
+            dgvGrid.BeginEdit(True)
+            dgvGrid.EditingControl.Text = strName & " C"
+            dgvGrid.NotifyCurrentCellDirty(True)
+            Assert.Empty(AnswerMessageBoxes(Sub()
+                                                dgvGrid.EndEdit()
+                                                WaitFor(Function() clsDBLocation.GetDataRow(New SqlParameter("@LocationDescription", strName & " C")) IsNot Nothing, 3)
+                                            End Sub))
+            Assert.NotNull(clsDBLocation.GetDataRow(New SqlParameter("@LocationDescription", strName & " C")))
+
             SelectGridRow(frm.dgView, "Location Description", strName & " B")
             Dim lstTexts As List(Of String) = AnswerMessageBoxes(Sub() frm.btnDelete.PerformClick(), DialogResult.Yes)
             Assert.Equal({"Are you sure you want to delete this record?"}, lstTexts)
@@ -109,6 +121,15 @@ Public Class FormTests
         Assert.Equal("C12", drItem("ItemCertificateNo"))
         Assert.Equal(True, drItem("ItemisRepaired"))
         Assert.Equal(clsDBLocation.GetDataRow(New SqlParameter("@LocationDescription", "Loc " & strTag))("LocationID"), drItem("ItemLocationID"))
+
+        ' An item stored without a barcode takes the one entered when it is edited.
+        Dim guidBlank As Guid = clsDBItem.Insert("1", "2", "4", "2T", drItem("ItemLocationID"), "C13", "Green", False, False, "JD", "", "", Now, drItem("ItemDescriptionID"), "", "", Date.UtcNow)
+        Using frm As New frmAddEditItem(guidBlank)
+            ShowForm(frm)
+            frm.txtBarcode.Text = strBarcode & "-2"
+            Assert.Equal({"Saved successfully!"}, AnswerMessageBoxes(Sub() ClickButton(frm, "Save")))
+        End Using
+        Assert.Equal(guidBlank, clsDBItem.GetDataRow(New SqlParameter("@ItemBarcode", strBarcode & "-2"))("ItemID"))
     End Sub
 
     <Fact>

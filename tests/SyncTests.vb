@@ -55,12 +55,17 @@ Public Class SyncTests
         MakeDeviceDatabase(strFile)
 
         Dim objHelper As New clsSyncHelper(g_strConnectionString)
-        Dim intBatches As Integer = 0
-        AddHandler objHelper.CEServerBatchAppliedEvent, Sub(sender, e) intBatches += 1
+        Dim lstServerBatches As New List(Of UInteger)
+        Dim lstDeviceBatches As New List(Of UInteger)
+        AddHandler objHelper.SQLServerBatchSpooledEvent, Sub(sender, e) lstServerBatches.Add(e.CurrentBatchNumber)
+        AddHandler objHelper.CEServerBatchAppliedEvent, Sub(sender, e) lstDeviceBatches.Add(e.CurrentBatchNumber)
         Dim objStats As Microsoft.Synchronization.SyncOperationStatistics = objHelper.SyncData(g_strConnectionString, "Data source=" & strFile)
 
         Assert.Equal(ServerRows(), objStats.UploadChangesTotal)
-        Assert.True(intBatches > 0)
+        ' Each batch is reported once, by the server as it spools and by the device as it applies.
+        Assert.NotEmpty(lstDeviceBatches)
+        Assert.Equal(lstDeviceBatches.Distinct(), lstServerBatches)
+        Assert.Equal(lstDeviceBatches.Distinct(), lstDeviceBatches)
         Assert.Equal("JD", ReadDevice(strFile, "SELECT ItemInitials FROM Item WHERE ItemBarcode = 'S-" & strTag & "'"))
         Assert.Equal(CLng(clsDBLocation.GetDataTable().Rows.Count), ReadDevice(strFile, "SELECT COUNT(*) FROM Location"))
         Assert.Equal(1L, ReadDevice(strFile, "SELECT COUNT(*) FROM Description WHERE DescriptionDescription = 'Sync desc " & strTag & "'"))

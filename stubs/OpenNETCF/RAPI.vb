@@ -16,8 +16,9 @@ Namespace OpenNETCF.Desktop.Communication
 #Region " Types "
 
         ''' <summary>
-        ''' Attributes of a device file. A folder gives exactly FILE_ATTRIBUTE_DIRECTORY and a plain
-        ''' file gives FILE_ATTRIBUTE_NORMAL.
+        ''' Attributes of a device file, as Windows numbers them. A folder carries
+        ''' FILE_ATTRIBUTE_DIRECTORY and a plain file FILE_ATTRIBUTE_NORMAL, each with any other flag
+        ''' it has (a name starting with "." is hidden here).
         ''' </summary>
         Public Enum RAPIFileAttributes As Integer
             FILE_ATTRIBUTE_DIRECTORY = &H10
@@ -106,13 +107,13 @@ Namespace OpenNETCF.Desktop.Communication
         End Function
 
         ''' <summary>
-        ''' Gives FILE_ATTRIBUTE_DIRECTORY for a folder and FILE_ATTRIBUTE_NORMAL for a file.
+        ''' Gives the attributes of a folder or file, such as FILE_ATTRIBUTE_DIRECTORY with the hidden
+        ''' flag for a folder named ".old".
         ''' </summary>
         Public Function GetDeviceFileAttributes(ByVal strDevicePath As String) As RAPIFileAttributes
             CheckDocked()
             Dim strLocal As String = MapDevicePath(strDevicePath)
-            If Directory.Exists(strLocal) Then Return RAPIFileAttributes.FILE_ATTRIBUTE_DIRECTORY
-            If File.Exists(strLocal) Then Return RAPIFileAttributes.FILE_ATTRIBUTE_NORMAL
+            If Directory.Exists(strLocal) OrElse File.Exists(strLocal) Then Return CType(File.GetAttributes(strLocal), RAPIFileAttributes)
             Throw New ApplicationException("Could not find the device file " & strDevicePath)
         End Function
 
