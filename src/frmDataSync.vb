@@ -284,19 +284,19 @@ Public Class frmDataSync
     End Function
 
     ''' <summary>
-    ''' The sync button is enabled only while x_rapi reports a connection. Otherwise a connect is
+    ''' The sync button is enabled only while g_Rapi reports a connection. Otherwise a connect is
     ''' attempted and the next tick checks again.
     ''' </summary>
     Private Sub CheckConnection()
         Try
-            If x_rapi.Connected Then
+            If g_Rapi.Connected Then
                 lblStatus.Text = "Device connected...."
                 lblStatus.ForeColor = Color.Green
                 tmrSync.Enabled = True
                 btnSync.Enabled = True
             Else
                 btnSync.Enabled = False
-                x_rapi.Connect()
+                g_Rapi.Connect()
                 tmrSync.Enabled = True
             End If
         Catch ex As Exception
@@ -330,7 +330,7 @@ Public Class frmDataSync
         Me.tmrSync.Enabled = False
 
         Try
-            If x_rapi.Connected Then
+            If g_Rapi.Connected Then
 
                 Me.RichTextBox1.Text = ""
                 lblStatus.ForeColor = Color.Black
@@ -463,7 +463,7 @@ Public Class frmDataSync
             'Copy mobile's database to local
             SetText(lblStatus, "Initializing database in Mobile Device. Please wait...")
             Application.DoEvents()
-            x_rapi.CopyFileFromDevice(strTempDbFileName, g_strMobileCEDatabaseFilePath, True)
+            g_Rapi.CopyFileFromDevice(strTempDbFileName, g_strMobileCEDatabaseFilePath, True)
 
             'SYNC device's and pc's data
             m_synchHelper = New clsSyncHelper(g_strConnectionString)
@@ -476,7 +476,7 @@ Public Class frmDataSync
             Application.DoEvents()
             ' Backup is taken on the device before the live file is replaced, so the pre-sync
             ' database survives a bad copy.
-            x_rapi.CopyFileOnDevice(g_strMobileCEDatabaseFilePath, g_strMobileCEDatabaseBKFilePath, True)
+            g_Rapi.CopyFileOnDevice(g_strMobileCEDatabaseFilePath, g_strMobileCEDatabaseBKFilePath, True)
 
             bgWorker.ReportProgress(30)
 
@@ -485,7 +485,7 @@ Public Class frmDataSync
             'Refresh device's active database
             SetText(lblStatus, "Refreshing database in Mobile Device. Please wait...")
             Application.DoEvents()
-            x_rapi.CopyFileToDevice(strTempDbFileName, g_strMobileCEDatabaseFilePath, True)
+            g_Rapi.CopyFileToDevice(strTempDbFileName, g_strMobileCEDatabaseFilePath, True)
             ' The temp file is deleted only after it has been copied back. An exception earlier
             ' leaves it in the temp folder.
             DeleteFile(strTempDbFileName)

@@ -16,7 +16,7 @@ Module mdlDecleration
     ''' <summary>
     ''' The program's one connection to the docked device.
     ''' </summary>
-    Public x_rapi As New RAPI
+    Public g_Rapi As New RAPI
     Public Const g_strAppSettingFileName As String = "AppSettings.xml"
     Public g_strConnectionString As String
     Public g_strSQLCEConnectionString As String

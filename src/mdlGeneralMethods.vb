@@ -134,7 +134,7 @@ Module mdlGeneralMethods
         Try
             Dim tmpSplit() As String = Split(strConn, "=")
             filePath = tmpSplit(1)
-            If (x_rapi.DeviceFileExists(filePath)) = True Then
+            If (g_Rapi.DeviceFileExists(filePath)) = True Then
                 blnDatabaseExists = True
             End If
         Catch ex As Exception
@@ -397,15 +397,15 @@ Module mdlGeneralMethods
         Dim entries As FileSystemInfo() = pDirSource.GetFileSystemInfos
 
         'now we enumerate the destination directory
-        dest = x_rapi.EnumFiles(strDirDestination & "\*.*")
+        dest = g_Rapi.EnumFiles(strDirDestination & "\*.*")
 
         'now we create a list of what's there
         Dim list As IDictionary = New Collections.Specialized.HybridDictionary
         ' A Nothing listing is treated as an empty destination, and the folder is created if it is
         ' absent.
         If dest Is Nothing Then
-            If Not x_rapi.DeviceFileExists(strDirDestination) Then
-                x_rapi.CreateDeviceDirectory(strDirDestination)
+            If Not g_Rapi.DeviceFileExists(strDirDestination) Then
+                g_Rapi.CreateDeviceDirectory(strDirDestination)
             End If
         Else
             Dim fi As FileInformation
@@ -436,7 +436,7 @@ Module mdlGeneralMethods
                     'copy it
                     Try
                         ' A failed copy is ignored; the file is tried again on the next sync.
-                        x_rapi.CopyFileToDevice(fsi.FullName, strDirDestination & "\" & fsi.Name, True)
+                        g_Rapi.CopyFileToDevice(fsi.FullName, strDirDestination & "\" & fsi.Name, True)
                     Catch ex As Exception
 
                     End Try
@@ -470,7 +470,7 @@ Module mdlGeneralMethods
         End If
 
         ' Enumerate the contents of the source directory
-        Dim deviceDirs As FileList = x_rapi.EnumFiles(strSrcDir & "\*.*")
+        Dim deviceDirs As FileList = g_Rapi.EnumFiles(strSrcDir & "\*.*")
 
         ' Gets information about the files and directories in
         ' the local directory
@@ -488,7 +488,7 @@ Module mdlGeneralMethods
         If deviceDirs IsNot Nothing Then
             For Each fi As FileInformation In deviceDirs
 
-                If (x_rapi.GetDeviceFileAttributes(strSrcDir & "\" & fi.FileName) And RAPI.RAPIFileAttributes.FILE_ATTRIBUTE_DIRECTORY) = 0 Then
+                If (g_Rapi.GetDeviceFileAttributes(strSrcDir & "\" & fi.FileName) And RAPI.RAPIFileAttributes.FILE_ATTRIBUTE_DIRECTORY) = 0 Then
                     ' If the current file exists and is newer than what is
                     ' already on the PC, then update it
                     Dim bExists As Boolean = False
@@ -507,13 +507,13 @@ Module mdlGeneralMethods
                         Try
                             ' The PC path is passed first and the device path second. Copy errors
                             ' are ignored.
-                            x_rapi.CopyFileFromDevice(strDestParent & "\" & fi.FileName, strSrcDir & "\" & fi.FileName, True)
+                            g_Rapi.CopyFileFromDevice(strDestParent & "\" & fi.FileName, strSrcDir & "\" & fi.FileName, True)
 
                         Catch ex As Exception
                         End Try
                     End If
 
-                ElseIf (x_rapi.GetDeviceFileAttributes(strSrcDir & "\" & fi.FileName) And RAPI.RAPIFileAttributes.FILE_ATTRIBUTE_DIRECTORY) <> 0 Then
+                ElseIf (g_Rapi.GetDeviceFileAttributes(strSrcDir & "\" & fi.FileName) And RAPI.RAPIFileAttributes.FILE_ATTRIBUTE_DIRECTORY) <> 0 Then
                     ' Call back into the sync routine to replicate
                     ' the directory
 

@@ -13,8 +13,8 @@ Namespace My
             g_strMobileCEDatabaseBKFilePath = g_AppSettings.MobileCEDatabaseBKFilePath
             g_strCertDirectory = g_AppSettings.CertDirectory
 
-            AddHandler x_rapi.ActiveSync.Active, AddressOf ActiveSync_Active
-            AddHandler x_rapi.ActiveSync.Disconnect, AddressOf ActiveSync_Disconnect
+            AddHandler g_Rapi.ActiveSync.Active, AddressOf ActiveSync_Active
+            AddHandler g_Rapi.ActiveSync.Disconnect, AddressOf ActiveSync_Disconnect
         End Sub
 
         Private Sub ActiveSync_Active()
