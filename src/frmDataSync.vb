@@ -370,18 +370,18 @@ Public Class frmDataSync
         Try
             Me.tmrSync.Enabled = False
 
-            If g_DeviceSynchronised = DeveiceConnStatus.Connected Then
+            If g_DeviceSynchronised = DeviceConnStatus.Connected Then
 
                 'Checking here
                 CheckConnection()
 
-            ElseIf g_DeviceSynchronised = DeveiceConnStatus.JustDisconnected Then
+            ElseIf g_DeviceSynchronised = DeviceConnStatus.JustDisconnected Then
 
                 lblStatus.Text = "Waiting for device... Try to re-plug in the device..."
                 lblStatus.ForeColor = Color.Black
                 tmrSync.Enabled = True
 
-            ElseIf g_DeviceSynchronised = DeveiceConnStatus.ProgramStart Then
+            ElseIf g_DeviceSynchronised = DeviceConnStatus.ProgramStart Then
 
                 ' Once set to 5000 ms the interval stays there. Only Load sets it back to 1000.
                 tmrSync.Interval = 5000

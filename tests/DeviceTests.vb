@@ -33,7 +33,7 @@ Public Class DeviceTests
 
             Directory.CreateDirectory(Path.Combine(m_strDevice, "My Documents", "BrivaTor"))
             WaitFor(Function() frm.btnSync.Enabled)
-            Assert.Equal(DeveiceConnStatus.Connected, g_DeviceSynchronised)
+            Assert.Equal(DeviceConnStatus.Connected, g_DeviceSynchronised)
             Assert.Equal("Device connected....", frm.lblStatus.Text)
             Assert.Equal(Color.Green, frm.lblStatus.ForeColor)
 
@@ -47,8 +47,8 @@ Public Class DeviceTests
             Assert.True(frm.btnSync.Enabled)
 
             Directory.Delete(m_strDevice, True)
-            WaitFor(Function() g_DeviceSynchronised = DeveiceConnStatus.JustDisconnected)
-            Assert.Equal(DeveiceConnStatus.JustDisconnected, g_DeviceSynchronised)
+            WaitFor(Function() g_DeviceSynchronised = DeviceConnStatus.JustDisconnected)
+            Assert.Equal(DeviceConnStatus.JustDisconnected, g_DeviceSynchronised)
             ' After the refusal the form still follows the device.
             WaitFor(Function() frm.lblStatus.Text.StartsWith("Waiting"))
             Assert.Equal("Waiting for device... Try to re-plug in the device...", frm.lblStatus.Text)

@@ -18,11 +18,11 @@ Namespace My
         End Sub
 
         Private Sub ActiveSync_Active()
-            g_DeviceSynchronised = DeveiceConnStatus.Connected
+            g_DeviceSynchronised = DeviceConnStatus.Connected
         End Sub
 
         Private Sub ActiveSync_Disconnect()
-            g_DeviceSynchronised = DeveiceConnStatus.JustDisconnected
+            g_DeviceSynchronised = DeviceConnStatus.JustDisconnected
         End Sub
 
     End Class

@@ -1,7 +1,7 @@
 Imports OpenNETCF.Desktop.Communication
 
-Module mdlDecleration
-    Public Enum DeveiceConnStatus
+Module mdlDeclaration
+    Public Enum DeviceConnStatus
         ProgramStart = 0
         JustDisconnected = 1
         Disconnected = 2
@@ -12,7 +12,7 @@ Module mdlDecleration
     ''' <summary>
     ''' Stays ProgramStart until other code assigns a new connection state.
     ''' </summary>
-    Public g_DeviceSynchronised As DeveiceConnStatus = DeveiceConnStatus.ProgramStart
+    Public g_DeviceSynchronised As DeviceConnStatus = DeviceConnStatus.ProgramStart
     ''' <summary>
     ''' The program's one connection to the docked device.
     ''' </summary>
