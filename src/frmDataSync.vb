@@ -49,11 +49,11 @@ Public Class frmDataSync
                 If dbLocalItem.Rows.Count > 0 Then
                     ' CDate, CStr and DirectCast throw on DBNull, so these columns must be filled
                     ' in both copies.
-                    Dim dtDeviceItemLastModifiedDateTime As DateTime = CDate(objDBItem.Rows(0)("ModifiedUTCTime"))
-                    Dim dtPCItemLastModifiedDateTime As DateTime = CDate(dbLocalItem.Rows(0)("ModifiedUTCTime"))
+                    Dim dtPCItemLastModifiedDateTime As DateTime = CDate(objDBItem.Rows(0)("ModifiedUTCTime"))
+                    Dim dtDeviceItemLastModifiedDateTime As DateTime = CDate(dbLocalItem.Rows(0)("ModifiedUTCTime"))
 
                     'Only update record when device's record is later than PC's record
-                    If dtPCItemLastModifiedDateTime > dtDeviceItemLastModifiedDateTime Then
+                    If dtDeviceItemLastModifiedDateTime > dtPCItemLastModifiedDateTime Then
                         Dim objItemSize As String = CStr(dbLocalItem.Rows(0)("ItemSize"))
                         Dim objItemLength As String = CStr(dbLocalItem.Rows(0)("ItemLength"))
                         Dim objItemNoOfLegs As String = CStr(dbLocalItem.Rows(0)("ItemNoOfLegs"))
@@ -78,7 +78,7 @@ Public Class frmDataSync
                             objItemCertificateNo, objItemLastTagged, objItemisRepaired, _
                             objItemisOutOfService, objItemInitials, objItemBarcode, _
                             objItemSerialNo, objItemLastScanned, objItemDescriptionID, _
-                            objItemNo, objItemCertFileName, dtPCItemLastModifiedDateTime)
+                            objItemNo, objItemCertFileName, dtDeviceItemLastModifiedDateTime)
 
                         intTotalRecords = intTotalRecords + 1
                     Else
@@ -107,14 +107,14 @@ Public Class frmDataSync
                     Dim objItemDescriptionID As Guid = DirectCast(dbLocalItem.Rows(0)("ItemDescriptionID"), Guid)
                     Dim objItemNo As String = CStr(dbLocalItem.Rows(0)("ItemNo"))
                     Dim objItemCertFileName As String = CStr(dbLocalItem.Rows(0)("ItemCertFileName"))
-                    Dim dtPCItemLastModifiedDateTime As DateTime = CDate(dbLocalItem.Rows(0)("ModifiedUTCTime"))
+                    Dim dtDeviceItemLastModifiedDateTime As DateTime = CDate(dbLocalItem.Rows(0)("ModifiedUTCTime"))
 
                     clsDBItem.Insert(objItemID, objItemSize, objItemLength, _
                             objItemNoOfLegs, objItemWWL, objItemLocationID, _
                             objItemCertificateNo, objItemLastTagged, objItemisRepaired, _
                             objItemisOutOfService, objItemInitials, objItemBarcode, _
                             objItemSerialNo, objItemLastScanned, objItemDescriptionID, _
-                            objItemNo, objItemCertFileName, dtPCItemLastModifiedDateTime)
+                            objItemNo, objItemCertFileName, dtDeviceItemLastModifiedDateTime)
 
                     intTotalRecords = intTotalRecords + 1
                 End If
@@ -163,14 +163,14 @@ Public Class frmDataSync
 
             If objDBLocation.Rows.Count > 0 Then
                 If dbLocalLocation.Rows.Count > 0 Then
-                    Dim dtDeviceLocationLastModifiedDateTime As DateTime = CDate(objDBLocation.Rows(0)("ModifiedUTCTime"))
-                    Dim dtPCLocationLastModifiedDateTime As DateTime = CDate(dbLocalLocation.Rows(0)("ModifiedUTCTime"))
+                    Dim dtPCLocationLastModifiedDateTime As DateTime = CDate(objDBLocation.Rows(0)("ModifiedUTCTime"))
+                    Dim dtDeviceLocationLastModifiedDateTime As DateTime = CDate(dbLocalLocation.Rows(0)("ModifiedUTCTime"))
 
                     'Only update record when device's record is later than PC's record
-                    If dtPCLocationLastModifiedDateTime > dtDeviceLocationLastModifiedDateTime Then
+                    If dtDeviceLocationLastModifiedDateTime > dtPCLocationLastModifiedDateTime Then
                         Dim objLocationDescription As String = CStr(dbLocalLocation.Rows(0)("LocationDescription"))
 
-                        clsDBLocation.Update(objLocationID, objLocationDescription, dtPCLocationLastModifiedDateTime)
+                        clsDBLocation.Update(objLocationID, objLocationDescription, dtDeviceLocationLastModifiedDateTime)
 
                         intTotalRecords = intTotalRecords + 1
                     Else
@@ -182,10 +182,10 @@ Public Class frmDataSync
             Else
                 ' Insert keeps the SQL CE ModifiedUTCTime rather than stamping a new one.
                 If dbLocalLocation.Rows.Count > 0 Then
-                    Dim dtPCLocationLastModifiedDateTime As DateTime = CDate(dbLocalLocation.Rows(0)("ModifiedUTCTime"))
+                    Dim dtDeviceLocationLastModifiedDateTime As DateTime = CDate(dbLocalLocation.Rows(0)("ModifiedUTCTime"))
                     Dim objLocationDescription As String = CStr(dbLocalLocation.Rows(0)("LocationDescription"))
 
-                    clsDBLocation.Insert(objLocationID, objLocationDescription, dtPCLocationLastModifiedDateTime)
+                    clsDBLocation.Insert(objLocationID, objLocationDescription, dtDeviceLocationLastModifiedDateTime)
 
                     intTotalRecords = intTotalRecords + 1
                 End If
@@ -233,14 +233,14 @@ Public Class frmDataSync
 
             If objDBDescription.Rows.Count > 0 Then
                 If dbLocalDescription.Rows.Count > 0 Then
-                    Dim dtDeviceDescriptionLastModifiedDateTime As DateTime = CDate(objDBDescription.Rows(0)("ModifiedUTCTime"))
-                    Dim dtPCDescriptionLastModifiedDateTime As DateTime = CDate(dbLocalDescription.Rows(0)("ModifiedUTCTime"))
+                    Dim dtPCDescriptionLastModifiedDateTime As DateTime = CDate(objDBDescription.Rows(0)("ModifiedUTCTime"))
+                    Dim dtDeviceDescriptionLastModifiedDateTime As DateTime = CDate(dbLocalDescription.Rows(0)("ModifiedUTCTime"))
 
                     'Only update record when device's record is later than PC's record
-                    If dtPCDescriptionLastModifiedDateTime > dtDeviceDescriptionLastModifiedDateTime Then
+                    If dtDeviceDescriptionLastModifiedDateTime > dtPCDescriptionLastModifiedDateTime Then
                         Dim objDescriptionDescription As String = CStr(dbLocalDescription.Rows(0)("DescriptionDescription"))
 
-                        clsDBDescription.Update(objDescriptionID, objDescriptionDescription, dtPCDescriptionLastModifiedDateTime)
+                        clsDBDescription.Update(objDescriptionID, objDescriptionDescription, dtDeviceDescriptionLastModifiedDateTime)
 
                         intTotalRecords = intTotalRecords + 1
                     Else
@@ -251,10 +251,10 @@ Public Class frmDataSync
                 End If
             Else
                 If dbLocalDescription.Rows.Count > 0 Then
-                    Dim dtPCDescriptionLastModifiedDateTime As DateTime = CDate(dbLocalDescription.Rows(0)("ModifiedUTCTime"))
+                    Dim dtDeviceDescriptionLastModifiedDateTime As DateTime = CDate(dbLocalDescription.Rows(0)("ModifiedUTCTime"))
                     Dim objDescriptionDescription As String = CStr(dbLocalDescription.Rows(0)("DescriptionDescription"))
 
-                    clsDBDescription.Insert(objDescriptionID, objDescriptionDescription, dtPCDescriptionLastModifiedDateTime)
+                    clsDBDescription.Insert(objDescriptionID, objDescriptionDescription, dtDeviceDescriptionLastModifiedDateTime)
 
                     intTotalRecords = intTotalRecords + 1
                 End If
@@ -454,11 +454,11 @@ Public Class frmDataSync
 
         Try
             'Create a temporary file
-            Dim strTempFile As String = Path.GetTempPath
+            Dim strTempFolder As String = Path.GetTempPath
             ' A new GUID name keeps each run's temp .sdf separate from any earlier leftover.
-            Dim strTempDbFileName As String = Path.Combine(strTempFile, Guid.NewGuid().ToString & ".sdf")
+            Dim strTempDbFileName As String = Path.Combine(strTempFolder, Guid.NewGuid().ToString & ".sdf")
             ' SQL Server Compact connection string pointing at the temp copy, not at the device.
-            Dim strTempDbFile As String = "Data source=" & strTempDbFileName
+            Dim strTempDbConnectionString As String = "Data source=" & strTempDbFileName
 
             'Copy mobile's database to local
             SetText(lblStatus, "Initializing database in Mobile Device. Please wait...")
@@ -467,7 +467,7 @@ Public Class frmDataSync
 
             'SYNC device's and pc's data
             m_synchHelper = New clsSyncHelper(g_strConnectionString)
-            m_statsSync = m_synchHelper.SyncData(g_strConnectionString, strTempDbFile)
+            m_statsSync = m_synchHelper.SyncData(g_strConnectionString, strTempDbConnectionString)
 
             bgWorker.ReportProgress(0)
 
