@@ -20,7 +20,7 @@ Friend NotInheritable Class clsDBItem_tracking
             Dim strSQL As String = "INSERT INTO [Item_tracking] ([ItemID], [PeerKey], [ModifiedUTCTime]) VALUES (@ItemID, @PeerKey, @ModifiedUTCTime)"
             ' The key is generated here before the insert, so it can be returned without reading
             ' it back. The caller receives it only if ExecuteNonQuery succeeded.
-            Dim g_ItemID As Guid = Guid.NewGuid()
+            Dim guidItemID As Guid = Guid.NewGuid()
 
             ' End Using closes and disposes the connection even when an exception leaves the
             ' block, so Close only runs on the success path.
@@ -28,7 +28,7 @@ Friend NotInheritable Class clsDBItem_tracking
                 scConnection.Open()
 
                 Using scCommand As New SqlCommand(strSQL, scConnection)
-                    scCommand.Parameters.Add("@ItemID", SqlDbType.UniqueIdentifier).Value = g_ItemID
+                    scCommand.Parameters.Add("@ItemID", SqlDbType.UniqueIdentifier).Value = guidItemID
                     If Not guidPeerKey.HasValue Then
                         ' A missing value is sent as DBNull.Value because a parameter whose Value
                         ' is Nothing counts as not supplied, and the statement fails.
@@ -50,7 +50,7 @@ Friend NotInheritable Class clsDBItem_tracking
                 End Using
                 scConnection.Close()
             End Using
-            Return g_ItemID
+            Return guidItemID
         Catch exApp As Exception
             ' Every failure, SqlException included, reaches the caller as ApplicationException
             ' with the original as InnerException. A caller catching SqlException directly never
@@ -109,10 +109,10 @@ Friend NotInheritable Class clsDBItem_tracking
         ' stTransaction overload.
         Try
             Dim strSQL As String = "INSERT INTO [Item_tracking] ([ItemID], [PeerKey], [ModifiedUTCTime]) VALUES (@ItemID, @PeerKey, @ModifiedUTCTime)"
-            Dim g_ItemID As Guid = Guid.NewGuid()
+            Dim guidItemID As Guid = Guid.NewGuid()
 
             Using scCommand As New SqlCommand(strSQL, scConnection)
-                scCommand.Parameters.Add("@ItemID", SqlDbType.UniqueIdentifier).Value = g_ItemID
+                scCommand.Parameters.Add("@ItemID", SqlDbType.UniqueIdentifier).Value = guidItemID
                 If Not guidPeerKey.HasValue Then
                     scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = DBNull.Value
                 Else
@@ -126,7 +126,7 @@ Friend NotInheritable Class clsDBItem_tracking
 
                 scCommand.ExecuteNonQuery()
             End Using
-            Return g_ItemID
+            Return guidItemID
         Catch exApp As Exception
             Throw New ApplicationException("clsDBItem_tracking.Insert: Error inserting record to table ""Item_tracking"": " & exApp.Message, exApp)
         End Try
@@ -177,10 +177,10 @@ Friend NotInheritable Class clsDBItem_tracking
         ' with the caller, so the new ItemID is only durable once the caller commits.
         Try
             Dim strSQL As String = "INSERT INTO [Item_tracking] ([ItemID], [PeerKey], [ModifiedUTCTime]) VALUES (@ItemID, @PeerKey, @ModifiedUTCTime)"
-            Dim g_ItemID As Guid = Guid.NewGuid()
+            Dim guidItemID As Guid = Guid.NewGuid()
 
             Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
-                scCommand.Parameters.Add("@ItemID", SqlDbType.UniqueIdentifier).Value = g_ItemID
+                scCommand.Parameters.Add("@ItemID", SqlDbType.UniqueIdentifier).Value = guidItemID
                 If Not guidPeerKey.HasValue Then
                     scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = DBNull.Value
                 Else
@@ -194,7 +194,7 @@ Friend NotInheritable Class clsDBItem_tracking
 
                 scCommand.ExecuteNonQuery()
             End Using
-            Return g_ItemID
+            Return guidItemID
         Catch exApp As Exception
             Throw New ApplicationException("clsDBItem_tracking.Insert: Error inserting record to table ""Item_tracking"": " & exApp.Message, exApp)
         End Try

@@ -187,9 +187,9 @@ Public Class clsSyncHelper
     ''' </summary>
     Private Function ReadTableWatermarks(ByVal dictionary As Dictionary(Of String, ULong)) As String
         Dim strBuilder As StringBuilder = New StringBuilder()
-        Dim dictionary2 As Dictionary(Of String, ULong) = New Dictionary(Of String, ULong)(dictionary)
+        Dim dictionaryCopy As Dictionary(Of String, ULong) = New Dictionary(Of String, ULong)(dictionary)
 
-        For Each pair As KeyValuePair(Of String, ULong) In dictionary2
+        For Each pair As KeyValuePair(Of String, ULong) In dictionaryCopy
             strBuilder.Append(pair.Key).Append(":").Append(pair.Value).Append(",")
         Next
 

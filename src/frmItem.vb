@@ -236,8 +236,8 @@ Public Class frmItem
                     ' Edit needs an active row and at most one selected row, so it never acts on a
                     ' multi-row selection.
                     If Not Me.dgItem.ActiveRow Is Nothing AndAlso Me.dgItem.Selected.Rows.Count <= 1 Then
-                        Dim g_strItemID As Guid = Me.dgItem.ActiveRow.Cells("ItemID").Value
-                        Dim frm As New frmAddEditItem(g_strItemID)
+                        Dim guidItemID As Guid = Me.dgItem.ActiveRow.Cells("ItemID").Value
+                        Dim frm As New frmAddEditItem(guidItemID)
                         frm.ShowDialog()
                         btnSearch_Click(Nothing, Nothing)
                     Else
@@ -246,8 +246,8 @@ Public Class frmItem
                 Case "Remove"
                     If Not Me.dgItem.ActiveRow Is Nothing AndAlso Me.dgItem.Selected.Rows.Count <= 1 Then
                         If MessageBox.Show("Are you sure you want to delete this record?", "Confirm...", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
-                            Dim g_strItemID As Guid = Me.dgItem.ActiveRow.Cells("ItemID").Value
-                            clsDBItem.Delete(g_strItemID)
+                            Dim guidItemID As Guid = Me.dgItem.ActiveRow.Cells("ItemID").Value
+                            clsDBItem.Delete(guidItemID)
                             btnSearch_Click(Nothing, Nothing)
                         End If
                     Else

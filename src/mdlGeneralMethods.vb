@@ -287,7 +287,7 @@ Module mdlGeneralMethods
     Public Function InsertLocationMobile(ByVal dsDataSet As DataSet) As Boolean
         Try
             Dim strLocationDescription As String = ""
-            Dim iLocationID As String = CStr(0)
+            Dim strLocationID As String = "0"
 
             Dim conn As Object = Nothing
 
@@ -298,10 +298,10 @@ Module mdlGeneralMethods
                 strLocationDescription = CStr(dr("LocationDescription"))
 
                 ' Apostrophes are doubled below so the values stay inside their quoted literals.
-                iLocationID = dr("LocationID").ToString
+                strLocationID = dr("LocationID").ToString
 
                 Dim strSQL As String = "INSERT INTO Location (LocationID, LocationDescription, ModifiedUTCTime) VALUES (" & _
-                  "'" & Replace(iLocationID, "'", "''") & "'," & _
+                  "'" & Replace(strLocationID, "'", "''") & "'," & _
                   "'" & Replace(strLocationDescription, "'", "''") & "', " & _
                   "'" & Date.UtcNow.ToString & "'" & _
                   ")"
@@ -326,17 +326,17 @@ Module mdlGeneralMethods
         Try
             Dim sqlCeCmd As SqlCeCommand = Nothing
             Dim strDescription As String = ""
-            Dim iDescriptionID As String = CStr(0)
+            Dim strDescriptionID As String = "0"
             Dim conn As Object = Nothing
 
             Dim strDeleteSQL As String = "Delete from Description"
             SQLCEExecuteNonQuery(strDeleteSQL)
             For Each dr As DataRow In dsDataSet.Tables(0).Rows
                 strDescription = CStr(dr("DescriptionDescription"))
-                iDescriptionID = dr("DescriptionID").ToString
+                strDescriptionID = dr("DescriptionID").ToString
 
                 Dim strSQL As String = "INSERT INTO Description (DescriptionID, DescriptionDescription, ModifiedUTCTime) VALUES (" & _
-                  "'" & Replace(iDescriptionID, "'", "''") & "'," & _
+                  "'" & Replace(strDescriptionID, "'", "''") & "'," & _
                   "'" & Replace(strDescription, "'", "''") & "', " & _
                   "'" & Date.UtcNow.ToString & "'" & _
                   ")"
@@ -368,12 +368,12 @@ Module mdlGeneralMethods
     ''' MMddyyyyHHmmss&gt;.jpg, for example "C12" followed by 14 digits and ".jpg". Two calls for
     ''' the same certificate within one second give the same path.
     ''' </summary>
-    Public Function GetCertFilePath(ByVal strDescription As String, ByVal strWLL As String, ByVal starCertNo As String) As String
+    Public Function GetCertFilePath(ByVal strDescription As String, ByVal strWLL As String, ByVal strCertNo As String) As String
         Dim strCertFolder As String = g_strCertDirectory & "\" & GetCertFolderPath(strDescription, strWLL)
         If Directory.Exists(strCertFolder) = False Then
             Directory.CreateDirectory(strCertFolder)
         End If
-        Return strCertFolder & "\" & starCertNo & Date.UtcNow.ToString("MMddyyyyHHmmss") & ".jpg"
+        Return strCertFolder & "\" & strCertNo & Date.UtcNow.ToString("MMddyyyyHHmmss") & ".jpg"
     End Function
 
     Public Function GetCertFolderPath(ByVal strDescription As String, ByVal strWLL As String) As String
