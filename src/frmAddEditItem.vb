@@ -16,7 +16,7 @@ Public Class frmAddEditItem
         m_guidID = guidID
     End Sub
 
-    Private Sub frmItem_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAddEditItem_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         PopulateDropDowns()
         PopulateData()

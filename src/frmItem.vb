@@ -15,7 +15,7 @@ Public Class frmItem
         PopulateGrid()
     End Sub
 
-    Private Sub frmReport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmItem_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         PopulateDropDowns()
         PopulateGrid()
     End Sub
