@@ -41,7 +41,7 @@ Friend NotInheritable Class clsDBLocation_tracking
 							If Not guidPeerKey.HasValue Then
 								scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = DBNull.Value
 							Else
-								scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = CType(guidPeerKey.Value, Guid)
+								scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = guidPeerKey.Value
 							End If
 							If Not dtModifiedUTCTime.HasValue Then
 								scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = DBNull.Value
@@ -50,7 +50,7 @@ Friend NotInheritable Class clsDBLocation_tracking
 								' 9999-12-31 and rounds to about 1/300 second. Date.MinValue
 								' (0001-01-01) therefore fails, and a time read back may differ
 								' from the one sent by a few milliseconds.
-								scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = CType(dtModifiedUTCTime.Value, Date)
+								scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = dtModifiedUTCTime.Value
 							End If
 				
 							scCommand.ExecuteNonQuery()
@@ -92,12 +92,12 @@ Friend NotInheritable Class clsDBLocation_tracking
 							If Not guidPeerKey.HasValue Then
 								scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = DBNull.Value
 							Else
-								scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = CType(guidPeerKey.Value, Guid)
+								scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = guidPeerKey.Value
 							End If
 							If Not dtModifiedUTCTime.HasValue Then
 								scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = DBNull.Value
 							Else
-								scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = CType(dtModifiedUTCTime.Value, Date)
+								scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = dtModifiedUTCTime.Value
 							End If
 				
 							scCommand.ExecuteNonQuery()
@@ -135,12 +135,12 @@ Friend NotInheritable Class clsDBLocation_tracking
 						If Not guidPeerKey.HasValue Then
 							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = DBNull.Value
 						Else
-							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = CType(guidPeerKey.Value, Guid)
+							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = guidPeerKey.Value
 						End If
 						If Not dtModifiedUTCTime.HasValue Then
 							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = DBNull.Value
 						Else
-							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = CType(dtModifiedUTCTime.Value, Date)
+							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = dtModifiedUTCTime.Value
 						End If
 				
 						scCommand.ExecuteNonQuery()
@@ -175,12 +175,12 @@ Friend NotInheritable Class clsDBLocation_tracking
 						If Not guidPeerKey.HasValue Then
 							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = DBNull.Value
 						Else
-							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = CType(guidPeerKey.Value, Guid)
+							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = guidPeerKey.Value
 						End If
 						If Not dtModifiedUTCTime.HasValue Then
 							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = DBNull.Value
 						Else
-							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = CType(dtModifiedUTCTime.Value, Date)
+							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = dtModifiedUTCTime.Value
 						End If
 				
 						scCommand.ExecuteNonQuery()
@@ -214,12 +214,12 @@ Friend NotInheritable Class clsDBLocation_tracking
 						If Not guidPeerKey.HasValue Then
 							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = DBNull.Value
 						Else
-							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = CType(guidPeerKey.Value, Guid)
+							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = guidPeerKey.Value
 						End If
 						If Not dtModifiedUTCTime.HasValue Then
 							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = DBNull.Value
 						Else
-							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = CType(dtModifiedUTCTime.Value, Date)
+							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = dtModifiedUTCTime.Value
 						End If
 				
 						scCommand.ExecuteNonQuery()
@@ -254,12 +254,12 @@ Friend NotInheritable Class clsDBLocation_tracking
 						If Not guidPeerKey.HasValue Then
 							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = DBNull.Value
 						Else
-							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = CType(guidPeerKey.Value, Guid)
+							scCommand.Parameters.Add("@PeerKey", SqlDbType.UniqueIdentifier).Value = guidPeerKey.Value
 						End If
 						If Not dtModifiedUTCTime.HasValue Then
 							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = DBNull.Value
 						Else
-							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = CType(dtModifiedUTCTime.Value, Date)
+							scCommand.Parameters.Add("@ModifiedUTCTime", SqlDbType.DateTime).Value = dtModifiedUTCTime.Value
 						End If
 				
 						scCommand.ExecuteNonQuery()
@@ -312,12 +312,12 @@ Friend NotInheritable Class clsDBLocation_tracking
 										If Not guidPeerKey.HasValue Then
 											dtTable.Rows(0)("PeerKey") = DBNull.Value
 										Else
-											dtTable.Rows(0)("PeerKey") = CType(guidPeerKey.Value, Guid)
+											dtTable.Rows(0)("PeerKey") = guidPeerKey.Value
 										End If
 										If Not dtModifiedUTCTime.HasValue Then
 											dtTable.Rows(0)("ModifiedUTCTime") = DBNull.Value
 										Else
-											dtTable.Rows(0)("ModifiedUTCTime") = CType(dtModifiedUTCTime.Value, Date)
+											dtTable.Rows(0)("ModifiedUTCTime") = dtModifiedUTCTime.Value
 										End If
 										sdaAdapter.Update(dtTable)
 									Else
@@ -407,12 +407,12 @@ Friend NotInheritable Class clsDBLocation_tracking
 									If Not guidPeerKey.HasValue Then
 										dtTable.Rows(0)("PeerKey") = DBNull.Value
 									Else
-										dtTable.Rows(0)("PeerKey") = CType(guidPeerKey.Value, Guid)
+										dtTable.Rows(0)("PeerKey") = guidPeerKey.Value
 									End If
 									If Not dtModifiedUTCTime.HasValue Then
 										dtTable.Rows(0)("ModifiedUTCTime") = DBNull.Value
 									Else
-										dtTable.Rows(0)("ModifiedUTCTime") = CType(dtModifiedUTCTime.Value, Date)
+										dtTable.Rows(0)("ModifiedUTCTime") = dtModifiedUTCTime.Value
 									End If
 									sdaAdapter.Update(dtTable)
 								Else
@@ -493,12 +493,12 @@ Friend NotInheritable Class clsDBLocation_tracking
 									If Not guidPeerKey.HasValue Then
 										dtTable.Rows(0)("PeerKey") = DBNull.Value
 									Else
-										dtTable.Rows(0)("PeerKey") = CType(guidPeerKey.Value, Guid)
+										dtTable.Rows(0)("PeerKey") = guidPeerKey.Value
 									End If
 									If Not dtModifiedUTCTime.HasValue Then
 										dtTable.Rows(0)("ModifiedUTCTime") = DBNull.Value
 									Else
-										dtTable.Rows(0)("ModifiedUTCTime") = CType(dtModifiedUTCTime.Value, Date)
+										dtTable.Rows(0)("ModifiedUTCTime") = dtModifiedUTCTime.Value
 									End If
 									sdaAdapter.Update(dtTable)
 								Else

@@ -52,9 +52,7 @@ Public Class clsSyncHelper
         CheckIfProviderNeedsSchema(TryCast(localProvider, SqlCeSyncProvider))
         CheckIfProviderNeedsSchema(TryCast(remoteProvider, SqlCeSyncProvider))
 
-        Dim syncStats As SyncOperationStatistics = syncOrchestrator.Synchronize()
-
-        Return syncStats
+        Return syncOrchestrator.Synchronize()
     End Function
 
 #End Region

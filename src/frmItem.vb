@@ -74,11 +74,8 @@ Public Class frmItem
         Dim sqlDescription As String
         Dim dt As DataTable
 
-        sqlDescription = ""
-
         sqlDescription = "SELECT DescriptionID, DescriptionDescription FROM Description ORDER BY DescriptionDescription"
         dsDescription = ReturnDataset(sqlDescription, "Description")
-        dt = New DataTable
         dt = dsDescription.Tables(0)
         cboDescription.DataSource = dt
         cboDescription.DisplayMember = "DescriptionDescription"
@@ -93,11 +90,8 @@ Public Class frmItem
         Dim sqlLocation As String
         Dim dt As DataTable
 
-        sqlLocation = ""
-
         sqlLocation = "SELECT LocationDescription, LocationCode FROM Location ORDER BY LocationDescription"
         dsLocation = ReturnDataset(sqlLocation, "Location")
-        dt = New DataTable
         dt = dsLocation.Tables(0)
         cboLocation.DataSource = dt
         cboLocation.DisplayMember = "LocationDescription"
